@@ -322,6 +322,7 @@ Public Class frmMain
         mnuWordRandomWriteSample.Enabled = _QCPU IsNot Nothing
         mnuWordRandomReadSample.Enabled = _QCPU IsNot Nothing
         mnuBitRandomWriteSample.Enabled = _QCPU IsNot Nothing
+        mnuBitRandomReadSample.Enabled = _QCPU IsNot Nothing
         mnuFillSampleWordDeives0.Enabled = _QCPU IsNot Nothing
         mnuFillSampleWordDevices9999.Enabled = _QCPU IsNot Nothing
         mnuSetSampleBitDeivesFalse.Enabled = _QCPU IsNot Nothing
@@ -503,7 +504,7 @@ Public Class frmMain
         ' Word Dn is at byte offset 2 × (n − 1000). D1000 is bytes 0–1 and D1001 is bytes 2–3.
         Dim value1 As UInt16 = DeviceConverter.ByteToUInt16(New Byte() {readdata.Item(0), readdata.Item(1)})
         Dim value2 As Int16 = DeviceConverter.ByteToInt16(New Byte() {readdata.Item(2), readdata.Item(3)})
-        Dim value3 As UInt32 = DeviceConverter.ByteToUInt16(readdata.ToList.GetRange(4, 4).ToArray)
+        Dim value3 As UInt32 = DeviceConverter.ByteToUInt32(readdata.ToList.GetRange(4, 4).ToArray)
         Dim value4 As Int32 = DeviceConverter.ByteToInt32(readdata.ToList.GetRange(8, 4).ToArray)
         ' D1006 starts at byte 12 and D1010 at byte 20. The D1010 slice of 6 bytes ends exactly at
         ' byte 26, the end of the buffer.
@@ -534,7 +535,7 @@ Public Class frmMain
         Dim value1 As UInt16 = WordReader.QuickRead(_QCPU, New WordAddress("D1000"), NumericDataTypeFlags.UnsignedSingleInt)
         Dim value2 As Int16 = WordReader.QuickRead(_QCPU, New WordAddress("D1001"), NumericDataTypeFlags.SignedSingleInt)
         Dim value3 As UInt32 = WordReader.QuickRead(_QCPU, New WordAddress("D1002"), NumericDataTypeFlags.UnsignedDoubleInt)
-        Dim value4 As Int32 = WordReader.QuickRead(_QCPU, New WordAddress("D1004"), NumericDataTypeFlags.SignedSingleInt)
+        Dim value4 As Int32 = WordReader.QuickRead(_QCPU, New WordAddress("D1004"), NumericDataTypeFlags.SignedDoubleInt)
         Dim value5 As String = WordReader.QuickRead(_QCPU, New WordAddress("D1006"), 4US, PLCEncoding.ShiftJIS)
         Dim value6 As String = WordReader.QuickRead(_QCPU, New WordAddress("D1010"), 3US, PLCEncoding.ShiftJIS)
 
