@@ -159,55 +159,46 @@ Public Class PlcServer
                     Next
                 End If
 
-            Case &H403
+            Case &H403, &H1402
+                If Command = &H1402 AndAlso SubCommand = 1 Then Return WriteRandomBits(Body, Position)
                 If SubCommand <> 0 Then Return Nothing
+                ' Single-word entries, then double-word entries; a write entry carries its value,
+                ' a double word with the low word first.
+                Dim Writes As New List(Of Integer())
                 Dim SingleCount As Integer = Take(Body, Position, 1)
                 Dim DoubleCount As Integer = Take(Body, Position, 1)
                 For i As Integer = 0 To SingleCount + DoubleCount - 1
                     Dim Address As Integer = Take(Body, Position, 3)
                     Dim Code As Integer = Take(Body, Position, 1)
                     If Not IsKnown(Code, False) Then Return Nothing
-                    ' A double-word entry gives the low word first.
                     For w As Integer = 0 To If(i < SingleCount, 0, 1)
-                        Put(Data, ReadWord(Code, Address + w), 2)
+                        If Command = &H1402 Then Writes.Add({Code, Address + w, Take(Body, Position, 2)}) Else Put(Data, ReadWord(Code, Address + w), 2)
                     Next
                 Next
-
-            Case &H1402
-                Dim Writes As New List(Of Integer())
-                If SubCommand = 0 Then
-                    Dim SingleCount As Integer = Take(Body, Position, 1)
-                    Dim DoubleCount As Integer = Take(Body, Position, 1)
-                    For i As Integer = 0 To SingleCount + DoubleCount - 1
-                        Dim Address As Integer = Take(Body, Position, 3)
-                        Dim Code As Integer = Take(Body, Position, 1)
-                        If Not IsKnown(Code, False) Then Return Nothing
-                        For w As Integer = 0 To If(i < SingleCount, 0, 1)
-                            Writes.Add({Code, Address + w, Take(Body, Position, 2)})
-                        Next
-                    Next
-                    For Each Entry As Integer() In Writes
-                        WriteWord(Entry(0), Entry(1), Entry(2))
-                    Next
-                ElseIf SubCommand = 1 Then
-                    Dim EntryCount As Integer = Take(Body, Position, 1)
-                    For i As Integer = 0 To EntryCount - 1
-                        Dim Address As Integer = Take(Body, Position, 3)
-                        Dim Code As Integer = Take(Body, Position, 1)
-                        If Not IsKnown(Code, True) Then Return Nothing
-                        Writes.Add({Code, Address, Take(Body, Position, 1)})
-                    Next
-                    For Each Entry As Integer() In Writes
-                        WriteBit(Entry(0), Entry(1), Entry(2) <> 0)
-                    Next
-                Else
-                    Return Nothing
-                End If
+                For Each Entry As Integer() In Writes
+                    WriteWord(Entry(0), Entry(1), Entry(2))
+                Next
 
             Case Else
                 Return Nothing
         End Select
         Return Data
+    End Function
+
+    ''' <summary>1402 subcommand 0001: a count, then entries of address, device code and value byte.</summary>
+    Private Function WriteRandomBits(Body As Byte(), Position As Integer) As List(Of Byte)
+        Dim Writes As New List(Of Integer())
+        Dim EntryCount As Integer = Take(Body, Position, 1)
+        For i As Integer = 0 To EntryCount - 1
+            Dim Address As Integer = Take(Body, Position, 3)
+            Dim Code As Integer = Take(Body, Position, 1)
+            If Not IsKnown(Code, True) Then Return Nothing
+            Writes.Add({Code, Address, Take(Body, Position, 1)})
+        Next
+        For Each Entry As Integer() In Writes
+            WriteBit(Entry(0), Entry(1), Entry(2) <> 0)
+        Next
+        Return New List(Of Byte)
     End Function
 
     Private Shared Function IsKnown(Code As Integer, IsBit As Boolean) As Boolean
