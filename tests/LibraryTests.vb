@@ -135,6 +135,14 @@ Public Class LibraryTests
     End Sub
 
     <Fact>
+    Public Sub AReplyArrivingInPartsIsReadWhole()
+        Using Link As New Relay(Plc.Port), Cpu As MelsecCPU = ConnectedCpu(Link.Port)
+            WordWriter.QuickWrite(Cpu, New WordAddress("D300"), 4000000000UI)
+            Assert.Equal(4000000000UI, WordReader.QuickRead(Cpu, New WordAddress("D300"), NumericDataTypeFlags.UnsignedDoubleInt))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ARefusedRequestGivesNothing()
         Dim Devices As New WordDeviceCollection
         Devices.Add(New UInt16Device(New WordAddress("D0"), 0))

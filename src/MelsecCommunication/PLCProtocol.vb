@@ -133,8 +133,8 @@ Public MustInherit Class PLCProtocol
     End Sub
 
     ''' <summary>
-    ''' Sends one frame, waits up to 15 seconds for bytes to arrive, then reads only what is
-    ''' available at that moment. Returns the bytes after the end code, or Nothing when an echoed
+    ''' Sends one frame and reads the whole reply, giving up when it is not all in within 15
+    ''' seconds of sending. Returns the bytes after the end code, or Nothing when an echoed
     ''' header field differs or the end code is not zero.
     ''' </summary>
     Protected Function SendMessage(Message As Byte()) As Byte()
@@ -150,14 +150,18 @@ Public MustInherit Class PLCProtocol
 
         ' Application.DoEvents keeps the window responsive while waiting, so UI handlers, timer
         ' ticks included, can run before this returns.
-        Do While _MelsecCPU.CommClient.Available <= 0
-            If TimeOut.AddSeconds(TimeOutSeconds) < Now Then Throw New Exception
-            Application.DoEvents()
-        Loop
+        ' A reply may arrive in several TCP segments, so reading goes on until the nine header
+        ' bytes and the count that its length field gives are all in.
+        Do
+            Do While _MelsecCPU.CommClient.Available <= 0
+                If TimeOut.AddSeconds(TimeOutSeconds) < Now Then Throw New Exception
+                Application.DoEvents()
+            Loop
 
-        ReDim RcvBuffer(_MelsecCPU.CommClient.Available - 1)
-        _MelsecCPU.CommClient.GetStream.Read(RcvBuffer, 0, RcvBuffer.Length)
-        Response.AddRange(RcvBuffer)
+            ReDim RcvBuffer(_MelsecCPU.CommClient.Available - 1)
+            _MelsecCPU.CommClient.GetStream.Read(RcvBuffer, 0, RcvBuffer.Length)
+            Response.AddRange(RcvBuffer)
+        Loop While Response.Count < 9 OrElse Response.Count - 9 < DeviceConverter.DecodeHeaderByte({Response(7), Response(8)}, True)
 
         ' Each check consumes its field from the front, so Response(0) is always the next unread
         ' byte, and the order must follow the frame layout. A reply shorter than the header throws
