@@ -55,7 +55,8 @@ Public Class frmDeviceOperation
     End Sub
 
     Private Sub frmDeviceOperation_Closing(sender As Object, e As CancelEventArgs) Handles Me.Closing
-        BitDeviceWatchWorker.CancelAsync()
+        ' The worker is already gone when a failed read has ended polling.
+        BitDeviceWatchWorker?.CancelAsync()
         ' Pumps messages until RunWorkerCompleted, which runs on the UI thread, sets the worker to
         ' Nothing. A blocking wait here would never see it. Cancellation is only checked between
         ' polls, so closing can take up to one interval plus one read.
@@ -118,6 +119,13 @@ Public Class frmDeviceOperation
     End Sub
 
     Private Sub BitDeviceWatchWorker_RunWorkerCompleted(sender As Object, e As RunWorkerCompletedEventArgs) Handles BitDeviceWatchWorker.RunWorkerCompleted
+        ' A read that throws ends polling, so the labels no longer follow the device.
+        If e.Error IsNot Nothing Then
+            lblHeaterStatus.Text = "Unknown"
+            lblN2ValveStatus.Text = "Unknown"
+            lblBlowerFanStatus.Text = "Unknown"
+            MessageBox.Show("Device status read failed.")
+        End If
         BitDeviceWatchWorker.Dispose()
         ' Setting this to Nothing is the signal the Closing loop waits for.
         BitDeviceWatchWorker = Nothing

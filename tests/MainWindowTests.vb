@@ -219,4 +219,28 @@ Public Class MainWindowTests
         Assert.Empty(Application.OpenForms.OfType(Of frmDeviceOperation))
     End Sub
 
+    <Fact>
+    Public Sub ALostConnectionIsShownAndTheWindowStillCloses()
+        Using Cpu As MelsecCPU = ConnectedCpu(Plc.Port), Writer As New BitWriter(Cpu)
+            Writer.Write(New BitAddress(30, BitDeviceFlags.M), {True})
+        End Using
+        Using Link As New Relay(Plc.Port)
+            Connect(Main, Link.Port)
+            Dim Message As String = Nothing, Heater As String = Nothing
+
+            OpenMenu(Main.mnuPLC)
+            Answer(Of frmDeviceOperation)(AddressOf Main.mnuDeviceOperation.PerformClick,
+                Sub(Dialog)
+                    WaitFor(Function() Dialog.lblHeaterStatus.Text = "ACTIVE")
+                    Message = MessageShownBy(AddressOf Link.Cut)
+                    Heater = Dialog.lblHeaterStatus.Text
+                    Dialog.Close()
+                End Sub)
+
+            Assert.Equal("Device status read failed.", Message)
+            Assert.Equal("Unknown", Heater)
+            Assert.Empty(Application.OpenForms.OfType(Of frmDeviceOperation))
+        End Using
+    End Sub
+
 End Class
