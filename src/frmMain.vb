@@ -78,7 +78,7 @@ Public Class frmMain
         RemoveHandler _QCPU.ConnectionFailed, AddressOf QCPU_ConnectionFailed
 
         lblConnectionAddress.Text = _QCPU.CommClient.Client.RemoteEndPoint.ToString
-        lblEncoding.Text = _TextEncoding.ToString
+        lblEncoding.Text = [Enum].GetName(GetType(TextEncodeFlags), _TextEncoding.CodePage)
         ' The current recipe is loaded before the layout is enabled and before the index handler
         ' is attached, so this first read happens once and is not repeated.
         cmdLoad_Click(sender, e)

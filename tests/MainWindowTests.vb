@@ -1,5 +1,4 @@
 Imports System.IO
-Imports System.Text
 Imports PlcStandIn
 Imports RecipeEditorViaMC3eJet.MelsecCommunication
 
@@ -47,7 +46,7 @@ Public Class MainWindowTests
         Connect(Main, Plc.Port, ConnectAsync)
 
         Assert.Equal("127.0.0.1:" & Plc.Port.ToString, Main.lblConnectionAddress.Text)
-        Assert.Equal(Encoding.GetEncoding(932).ToString, Main.lblEncoding.Text)
+        Assert.Equal("ShiftJIS", Main.lblEncoding.Text)
         Assert.Equal("焼成", Main.txtTitle.Text)
     End Sub
 
