@@ -134,6 +134,8 @@ Public Class MelsecCPU
 
         Try
             CommClient.Connect(DirectCast(e.Argument, IPEndPoint))
+            ' The timer has already reported failure, so a late connection is closed, not kept.
+            If DirectCast(sender, BackgroundWorker).CancellationPending Then CommClient.Close()
 
         Catch ex As Exception
             CommClient.Close()
@@ -171,10 +173,11 @@ Public Class MelsecCPU
 
     ''' <summary>
     ''' Fires after five seconds. Because RunWorkerCompleted is unhooked, a connection that succeeds
-    ''' later is neither stored nor reported.
+    ''' later is neither stored nor reported; the cancellation makes the worker close it.
     ''' </summary>
     Private Sub CommWDT_Tick(sender As Object, e As EventArgs)
         CommWDT.Enabled = False
+        ConnectionCreator.CancelAsync()
 
         RemoveHandler CommWDT.Tick, AddressOf CommWDT_Tick
         CommWDT.Dispose()
