@@ -75,10 +75,10 @@ Partial Class frmMain
         Me.mnuWordRandomReadSample = New System.Windows.Forms.ToolStripMenuItem()
         Me.mnuBitRandomWriteSample = New System.Windows.Forms.ToolStripMenuItem()
         Me.tssSample05 = New System.Windows.Forms.ToolStripSeparator()
-        Me.mnuFillSampleWordDeives0 = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuFillSampleWordDevices0 = New System.Windows.Forms.ToolStripMenuItem()
         Me.mnuFillSampleWordDevices9999 = New System.Windows.Forms.ToolStripMenuItem()
         Me.tssSample06 = New System.Windows.Forms.ToolStripSeparator()
-        Me.mnuSetSampleBitDeivesFalse = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuSetSampleBitDevicesFalse = New System.Windows.Forms.ToolStripMenuItem()
         Me.mnuSetSampleBitDevicesTrue = New System.Windows.Forms.ToolStripMenuItem()
         Me.stsStatus = New System.Windows.Forms.StatusStrip()
         Me.lblConnectionAddress = New System.Windows.Forms.ToolStripStatusLabel()
@@ -397,7 +397,7 @@ Partial Class frmMain
         '
         'mnuSample
         '
-        Me.mnuSample.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuWordWriteSample1, Me.mnuWordWriteSample2, Me.mnuWordWriteSample3, Me.tssSample01, Me.mnuWordReadSample1, Me.mnuWordReadSample2, Me.mnuWordReadSample3, Me.tssSample02, Me.mnuBitWriteSample1, Me.mnuBitWriteSample2, Me.mnuBitWriteSample3, Me.tssSample03, Me.mnuBitReadSample1, Me.mnuBitReadSample2, Me.tssSample04, Me.mnuWordRandomWriteSample, Me.mnuWordRandomReadSample, Me.mnuBitRandomWriteSample, Me.mnuBitRandomReadSample, Me.tssSample05, Me.mnuFillSampleWordDeives0, Me.mnuFillSampleWordDevices9999, Me.tssSample06, Me.mnuSetSampleBitDeivesFalse, Me.mnuSetSampleBitDevicesTrue})
+        Me.mnuSample.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuWordWriteSample1, Me.mnuWordWriteSample2, Me.mnuWordWriteSample3, Me.tssSample01, Me.mnuWordReadSample1, Me.mnuWordReadSample2, Me.mnuWordReadSample3, Me.tssSample02, Me.mnuBitWriteSample1, Me.mnuBitWriteSample2, Me.mnuBitWriteSample3, Me.tssSample03, Me.mnuBitReadSample1, Me.mnuBitReadSample2, Me.tssSample04, Me.mnuWordRandomWriteSample, Me.mnuWordRandomReadSample, Me.mnuBitRandomWriteSample, Me.mnuBitRandomReadSample, Me.tssSample05, Me.mnuFillSampleWordDevices0, Me.mnuFillSampleWordDevices9999, Me.tssSample06, Me.mnuSetSampleBitDevicesFalse, Me.mnuSetSampleBitDevicesTrue})
         Me.mnuSample.Name = "mnuSample"
         Me.mnuSample.Size = New System.Drawing.Size(57, 20)
         Me.mnuSample.Text = "Sample"
@@ -511,11 +511,11 @@ Partial Class frmMain
         Me.tssSample05.Name = "tssSample05"
         Me.tssSample05.Size = New System.Drawing.Size(225, 6)
         '
-        'mnuFillSampleWordDeives0
+        'mnuFillSampleWordDevices0
         '
-        Me.mnuFillSampleWordDeives0.Name = "mnuFillSampleWordDeives0"
-        Me.mnuFillSampleWordDeives0.Size = New System.Drawing.Size(228, 22)
-        Me.mnuFillSampleWordDeives0.Text = "Fill sample word devices 0"
+        Me.mnuFillSampleWordDevices0.Name = "mnuFillSampleWordDevices0"
+        Me.mnuFillSampleWordDevices0.Size = New System.Drawing.Size(228, 22)
+        Me.mnuFillSampleWordDevices0.Text = "Fill sample word devices 0"
         '
         'mnuFillSampleWordDevices9999
         '
@@ -528,11 +528,11 @@ Partial Class frmMain
         Me.tssSample06.Name = "tssSample06"
         Me.tssSample06.Size = New System.Drawing.Size(225, 6)
         '
-        'mnuSetSampleBitDeivesFalse
+        'mnuSetSampleBitDevicesFalse
         '
-        Me.mnuSetSampleBitDeivesFalse.Name = "mnuSetSampleBitDeivesFalse"
-        Me.mnuSetSampleBitDeivesFalse.Size = New System.Drawing.Size(228, 22)
-        Me.mnuSetSampleBitDeivesFalse.Text = "Set sample bit devices FALSE"
+        Me.mnuSetSampleBitDevicesFalse.Name = "mnuSetSampleBitDevicesFalse"
+        Me.mnuSetSampleBitDevicesFalse.Size = New System.Drawing.Size(228, 22)
+        Me.mnuSetSampleBitDevicesFalse.Text = "Set sample bit devices FALSE"
         '
         'mnuSetSampleBitDevicesTrue
         '
@@ -652,10 +652,10 @@ Partial Class frmMain
     Friend WithEvents mnuWordRandomReadSample As ToolStripMenuItem
     Friend WithEvents mnuBitRandomWriteSample As ToolStripMenuItem
     Friend WithEvents tssSample05 As ToolStripSeparator
-    Friend WithEvents mnuFillSampleWordDeives0 As ToolStripMenuItem
+    Friend WithEvents mnuFillSampleWordDevices0 As ToolStripMenuItem
     Friend WithEvents mnuFillSampleWordDevices9999 As ToolStripMenuItem
     Friend WithEvents tssSample06 As ToolStripSeparator
-    Friend WithEvents mnuSetSampleBitDeivesFalse As ToolStripMenuItem
+    Friend WithEvents mnuSetSampleBitDevicesFalse As ToolStripMenuItem
     Friend WithEvents mnuSetSampleBitDevicesTrue As ToolStripMenuItem
     Friend WithEvents mnuTopMost As ToolStripMenuItem
     Friend WithEvents ToolStripSeparator1 As ToolStripSeparator

@@ -323,14 +323,14 @@ Public Class frmMain
         mnuWordRandomReadSample.Enabled = _QCPU IsNot Nothing
         mnuBitRandomWriteSample.Enabled = _QCPU IsNot Nothing
         mnuBitRandomReadSample.Enabled = _QCPU IsNot Nothing
-        mnuFillSampleWordDeives0.Enabled = _QCPU IsNot Nothing
+        mnuFillSampleWordDevices0.Enabled = _QCPU IsNot Nothing
         mnuFillSampleWordDevices9999.Enabled = _QCPU IsNot Nothing
-        mnuSetSampleBitDeivesFalse.Enabled = _QCPU IsNot Nothing
+        mnuSetSampleBitDevicesFalse.Enabled = _QCPU IsNot Nothing
         mnuSetSampleBitDevicesTrue.Enabled = _QCPU IsNot Nothing
 
     End Sub
 
-    Private Sub mnuFillSampleWordDeives0_Click(sender As Object, e As EventArgs) Handles mnuFillSampleWordDeives0.Click
+    Private Sub mnuFillSampleWordDevices0_Click(sender As Object, e As EventArgs) Handles mnuFillSampleWordDevices0.Click
         ClearSampleWordArea(0)
     End Sub
 
@@ -338,7 +338,7 @@ Public Class frmMain
         ClearSampleWordArea(9999)
     End Sub
 
-    Private Sub mnuSetSampleBitDeivesFalse_Click(sender As Object, e As EventArgs) Handles mnuSetSampleBitDeivesFalse.Click
+    Private Sub mnuSetSampleBitDevicesFalse_Click(sender As Object, e As EventArgs) Handles mnuSetSampleBitDevicesFalse.Click
         ClearSampleBitArea(False)
     End Sub
 

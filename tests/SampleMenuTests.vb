@@ -61,7 +61,7 @@ Public Class SampleMenuTests
     <Fact>
     Public Sub WordWriteSamplesWriteTheSameLayout()
         For Each Item As ToolStripMenuItem In {Main.mnuWordWriteSample1, Main.mnuWordWriteSample2, Main.mnuWordWriteSample3}
-            Run(Main.mnuFillSampleWordDeives0)
+            Run(Main.mnuFillSampleWordDevices0)
             Run(Item)
 
             Dim Data As DataBuilder
@@ -97,7 +97,7 @@ Public Class SampleMenuTests
     Public Sub BitWriteSamplesWriteTheSamePattern()
         Dim Pattern As Boolean() = {True, False, True, True, False, True, False, True}
         For Each Item As ToolStripMenuItem In {Main.mnuBitWriteSample1, Main.mnuBitWriteSample2, Main.mnuBitWriteSample3}
-            Run(Main.mnuSetSampleBitDeivesFalse)
+            Run(Main.mnuSetSampleBitDevicesFalse)
             Run(Item)
             Assert.Equal(Pattern, ReadBits("M1000", 8))
         Next
@@ -154,8 +154,8 @@ Public Class SampleMenuTests
         Assert.Equal(Enumerable.Repeat(True, 32).Concat({False}), ReadBits("M1000", 33))
         Assert.Equal(Enumerable.Repeat(True, 32).Concat({False}), ReadBits("Y0", 33))
 
-        Run(Main.mnuFillSampleWordDeives0)
-        Run(Main.mnuSetSampleBitDeivesFalse)
+        Run(Main.mnuFillSampleWordDevices0)
+        Run(Main.mnuSetSampleBitDevicesFalse)
         Assert.Equal(0S, WordReader.QuickRead(Cpu, New WordAddress("D1029"), NumericDataTypeFlags.SignedSingleInt))
         Assert.Equal(Enumerable.Repeat(False, 32), ReadBits("Y0", 32))
     End Sub
