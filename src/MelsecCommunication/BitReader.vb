@@ -47,7 +47,7 @@ Public Class BitReader
             .AddRange(_Subheader)
             .AddRange(_NetworkNumber)
             .AddRange(_PCNumber)
-            .AddRange(_DestinationIONUmber)
+            .AddRange(_DestinationIONumber)
             .AddRange(_DestinationStationNumber)
             .AddRange(_RequestDataBytes)
 

@@ -45,7 +45,7 @@ Public Class BitWriter
             .AddRange(_Subheader)
             .AddRange(_NetworkNumber)
             .AddRange(_PCNumber)
-            .AddRange(_DestinationIONUmber)
+            .AddRange(_DestinationIONumber)
             .AddRange(_DestinationStationNumber)
             .AddRange(_RequestDataBytes)
 

@@ -42,7 +42,7 @@ Public MustInherit Class PLCProtocol
     Protected _Subheader As Byte()
     Protected _NetworkNumber As Byte()
     Protected _PCNumber As Byte()
-    Protected _DestinationIONUmber As Byte()
+    Protected _DestinationIONumber As Byte()
     Protected _DestinationStationNumber As Byte()
     Protected _WatchDogTimer As Byte()
     Protected _Command As Byte()
@@ -60,7 +60,7 @@ Public MustInherit Class PLCProtocol
         _PCNumber = DeviceConverter.EncodeHeaderByte(DefaultPCNumber, 1, False)
         ' The flag passed with each header field must match the one used to decode the same field
         ' in SendMessage, or the echoed values compare unequal.
-        _DestinationIONUmber = DeviceConverter.EncodeHeaderByte(DefaultDestinationIONumber, 2, True)
+        _DestinationIONumber = DeviceConverter.EncodeHeaderByte(DefaultDestinationIONumber, 2, True)
         _DestinationStationNumber = DeviceConverter.EncodeHeaderByte(DefaultDestinationStationNumber, 1, False)
         _WatchDogTimer = DeviceConverter.EncodeHeaderByte(DefaultWatchDogTimer, 2, True)
         _Command = DeviceConverter.EncodeHeaderByte(Command, 2, True)
@@ -141,7 +141,7 @@ Public MustInherit Class PLCProtocol
         Dim RcvBuffer As Byte()
         Dim Response As New List(Of Byte)
         Dim ValidationStatus As Boolean = True
-        Dim DataSize As Integer
+        Dim EndCode As Integer
         Dim TimeOut As Date
         Dim TimeOutSeconds As Integer = 15
 
@@ -188,11 +188,10 @@ Public MustInherit Class PLCProtocol
         Response.RemoveRange(0, 2)
 
         If ValidationStatus Then
-            ' Despite the name, this two-byte field is checked for zero; any nonzero value makes
-            ' the call return Nothing.
-            DataSize = DeviceConverter.DecodeHeaderByte({Response(0), Response(1)}, True)
+            ' Any nonzero end code makes the call return Nothing.
+            EndCode = DeviceConverter.DecodeHeaderByte({Response(0), Response(1)}, True)
             Response.RemoveRange(0, 2)
-            If DataSize = 0 Then
+            If EndCode = 0 Then
                 Return Response.ToArray
 
             Else

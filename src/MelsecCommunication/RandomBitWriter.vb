@@ -34,7 +34,7 @@ Public Class RandomBitWriter
             .AddRange(_Subheader)
             .AddRange(_NetworkNumber)
             .AddRange(_PCNumber)
-            .AddRange(_DestinationIONUmber)
+            .AddRange(_DestinationIONumber)
             .AddRange(_DestinationStationNumber)
             .AddRange(_RequestDataBytes)
             .AddRange(_WatchDogTimer)

@@ -23,7 +23,7 @@ Public Class RandomWordReader
         Dim result As Byte() = SendMessage(msg)
         ' When no response comes back the returned dictionary stays empty.
         If result Is Nothing = False Then
-            RefrectResponse(result)
+            ReflectResponse(result)
         End If
         Return _ResponseBuffer
     End Function
@@ -43,7 +43,7 @@ Public Class RandomWordReader
             .AddRange(_Subheader)
             .AddRange(_NetworkNumber)
             .AddRange(_PCNumber)
-            .AddRange(_DestinationIONUmber)
+            .AddRange(_DestinationIONumber)
             .AddRange(_DestinationStationNumber)
             .AddRange(_RequestDataBytes)
             .AddRange(_WatchDogTimer)
@@ -54,7 +54,7 @@ Public Class RandomWordReader
             .AddRange(DoubleWordCount)
 
             ' Single-word entries must precede double-word entries to match the two counts above
-            ' and the parse order in RefrectResponse.
+            ' and the parse order in ReflectResponse.
             For Each dev As WordDeviceDefinition In _ReadDevices.SingleWordDevices
                 .AddRange(dev.GetBytes(AccessModeFlags.Read))
             Next
@@ -68,7 +68,7 @@ Public Class RandomWordReader
         Return result.ToArray
     End Function
 
-    Private Sub RefrectResponse(Response As Byte())
+    Private Sub ReflectResponse(Response As Byte())
         Dim responseparser As New DataBuilder(Response)
         _ResponseBuffer = New Dictionary(Of String, Object)
         ' Every address gets a key first, so a device whose type matches no case below still

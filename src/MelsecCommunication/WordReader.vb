@@ -86,7 +86,7 @@ Public Class WordReader
             .AddRange(_Subheader)
             .AddRange(_NetworkNumber)
             .AddRange(_PCNumber)
-            .AddRange(_DestinationIONUmber)
+            .AddRange(_DestinationIONumber)
             .AddRange(_DestinationStationNumber)
             .AddRange(_RequestDataBytes)
 
