@@ -30,7 +30,7 @@ Public Class frmMain
 
     Public Sub New()
         InitializeComponent()
-        InitializeComponent2()
+        ResetConnection()
         ' The monitor is created hidden. It is only shown when the Sample menu opens.
         DebugMonitor = New frmDebugMonitor With {.Visible = False}
     End Sub
@@ -43,13 +43,13 @@ Public Class frmMain
     ''' The reset disconnects and disposes the CPU object before the debug monitor is disposed.
     ''' </summary>
     Private Sub frmMain_Closing(sender As Object, e As ComponentModel.CancelEventArgs) Handles Me.Closing
-        InitializeComponent2()
+        ResetConnection()
         If DebugMonitor IsNot Nothing Then
             DebugMonitor.Dispose()
         End If
     End Sub
 
-    Private Sub InitializeComponent2()
+    Private Sub ResetConnection()
         RemoveHandler spnRecipeIndex.ValueChanged, AddressOf spnRecipeIndex_ValueChanged
 
         If _QCPU IsNot Nothing Then
@@ -84,7 +84,7 @@ Public Class frmMain
         cmdLoad_Click(sender, e)
         tblContentLayout.Enabled = True
 
-        ' This handler is attached only after a successful connection. InitializeComponent2
+        ' This handler is attached only after a successful connection. ResetConnection
         ' detaches it before resetting the spinner, so changing the index reads from the PLC only
         ' while connected.
         AddHandler spnRecipeIndex.ValueChanged, AddressOf spnRecipeIndex_ValueChanged
@@ -101,7 +101,7 @@ Public Class frmMain
         ' After the message, the reset disposes the CPU object and sets it to Nothing, which
         ' enables the Connect menu again.
         MessageBox.Show("Connection failed.")
-        InitializeComponent2()
+        ResetConnection()
 
     End Sub
 
@@ -274,7 +274,7 @@ Public Class frmMain
     End Sub
 
     Private Sub mnuDisconnect_Click(sender As Object, e As EventArgs) Handles mnuDisconnect.Click
-        InitializeComponent2()
+        ResetConnection()
     End Sub
 
     Private Sub mnuPLC_DropDownOpening(sender As Object, e As EventArgs) Handles mnuPLC.DropDownOpening
