@@ -504,8 +504,8 @@ Public Class frmMain
         ' Word Dn is at byte offset 2 × (n − 1000). D1000 is bytes 0–1 and D1001 is bytes 2–3.
         Dim value1 As UInt16 = DeviceConverter.ByteToUInt16(New Byte() {readdata.Item(0), readdata.Item(1)})
         Dim value2 As Int16 = DeviceConverter.ByteToInt16(New Byte() {readdata.Item(2), readdata.Item(3)})
-        Dim value3 As UInt32 = DeviceConverter.ByteToUInt32(readdata.ToList.GetRange(4, 4).ToArray)
-        Dim value4 As Int32 = DeviceConverter.ByteToInt32(readdata.ToList.GetRange(8, 4).ToArray)
+        Dim value3 As UInt32 = DeviceConverter.ByteToUInt32(readdata.GetRange(4, 4).ToArray)
+        Dim value4 As Int32 = DeviceConverter.ByteToInt32(readdata.GetRange(8, 4).ToArray)
         ' D1006 starts at byte 12 and D1010 at byte 20. The D1010 slice of 6 bytes ends exactly at
         ' byte 26, the end of the buffer.
         Dim value5 As String = DeviceConverter.ByteToString(readdata.GetRange(12, 8).ToArray, PLCEncoding.ShiftJIS)
