@@ -19,12 +19,12 @@ Public Class DeviceConverter
         ' Pads the hex text with zeros and keeps only the rightmost Arrays*2 digits, so high
         ' digits that do not fit are dropped. Example: Value 300, Arrays 2 gives "012C"; Value
         ' 256, Arrays 1 gives "00".
-        Dim v1 As String = Microsoft.VisualBasic.Right(StrDup(Arrays * 2, "0") & Hex(Value), Arrays * 2)
+        Dim hexdigits As String = Microsoft.VisualBasic.Right(StrDup(Arrays * 2, "0") & Hex(Value), Arrays * 2)
         ' Hex値シリアル分割
         For i As Integer = 1 To Arrays Step 1
             ' Mid is 1-based; pair i starts at character i*2-1, so bytes come out most significant
             ' first.
-            result.Add(CByte(CInt("&H" & Mid(v1, i * 2 - 1, 2))))
+            result.Add(CByte(CInt("&H" & Mid(hexdigits, i * 2 - 1, 2))))
         Next
         ' 配列リバース
         If Invert Then result.Reverse()
@@ -37,15 +37,15 @@ Public Class DeviceConverter
     ''' <param name="Invert"></param>
     ''' <returns></returns>
     Public Shared Function DecodeHeaderByte(ValueArray() As Byte, Invert As Boolean) As Integer
-        Dim v2 As New List(Of Byte)
+        Dim bytes As New List(Of Byte)
         Dim result As String = "&H"
-        v2.AddRange(ValueArray)
+        bytes.AddRange(ValueArray)
 
         ' 配列リバース
-        If Invert Then v2.Reverse()
+        If Invert Then bytes.Reverse()
 
         ' 上位バイトより結合
-        For Each v As Byte In v2
+        For Each v As Byte In bytes
             result &= Microsoft.VisualBasic.Right("00" & Hex(v), 2)
         Next
 

@@ -41,8 +41,8 @@ Public Class RandomBitReader
         Dim result As New Dictionary(Of String, Boolean)
         Dim devicegroups As New Dictionary(Of BitDeviceFlags, List(Of Integer))
         Dim results As List(Of Boolean)
-        Dim tmp As List(Of Integer)
-        Dim tmp1 As Integer
+        Dim run As List(Of Integer)
+        Dim offset As Integer
 
         ' 論理連番デバイスに丸め込む。
         For Each bdd As BitDevice In Devices.Items
@@ -61,20 +61,20 @@ Public Class RandomBitReader
 
         ' 連番デバイスブロック単位でRead
         For Each dc As BitDeviceFlags In devicegroups.Keys
-            tmp = New List(Of Integer)
+            run = New List(Of Integer)
             For i As Integer = 0 To devicegroups(dc).Count - 1
-                tmp1 = devicegroups(dc).Item(i)
-                tmp.Add(tmp1)
+                offset = devicegroups(dc).Item(i)
+                run.Add(offset)
                 ' A run ends at the last offset or when the next one is not consecutive. Example:
                 ' offsets 3, 4, 5, 9 give one read of 3 bits from 3 and one of 1 bit from 9.
-                If i >= devicegroups(dc).Count - 1 OrElse devicegroups(dc)(i + 1) <> tmp1 + 1 Then
+                If i >= devicegroups(dc).Count - 1 OrElse devicegroups(dc)(i + 1) <> offset + 1 Then
                     Using reader As New BitReader(_MelsecCPU)
-                        results = reader.Read(New BitAddress(tmp(0), dc), tmp.Count)
+                        results = reader.Read(New BitAddress(run(0), dc), run.Count)
                     End Using
-                    For s As Integer = 0 To tmp.Count - 1
-                        result.Add(New BitAddress(tmp(s), dc).ToString, results(s))
+                    For s As Integer = 0 To run.Count - 1
+                        result.Add(New BitAddress(run(s), dc).ToString, results(s))
                     Next
-                    tmp = New List(Of Integer)
+                    run = New List(Of Integer)
                 End If
             Next
         Next
