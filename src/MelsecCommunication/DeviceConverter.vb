@@ -32,7 +32,7 @@ Public Class DeviceConverter
 
     End Function
 
-    ''' <summary>Byte配列からを取得します。(Byte配列リトルエンディアン)</summary>
+    ''' <summary>Byte配列からヘッダーデータ値を取得します。(Byte配列リトルエンディアン)</summary>
     ''' <param name="ValueArray"></param>
     ''' <param name="Invert"></param>
     ''' <returns></returns>
@@ -72,7 +72,7 @@ Public Class DeviceConverter
         Return BitConverter.ToUInt16(Source, 0)
     End Function
 
-    ''' <summary>Byte配列Listからを取得します。</summary>
+    ''' <summary>Byte配列ListからUInt16を取得します。</summary>
     ''' <param name="Source">Byte配列</param>
     ''' <returns></returns>
     Public Shared Function ByteToUInt16(Source As List(Of Byte), Optional CleanUpSource As Boolean = True) As UInt16
@@ -87,7 +87,7 @@ Public Class DeviceConverter
         Return w
     End Function
 
-    ''' <summary>Int16からByte配列にを設定します。</summary>
+    ''' <summary>Int16からByte配列を取得します。</summary>
     ''' <param name="Value"></param>
     ''' <returns></returns>
     Public Shared Function Int16ToByteArray(Value As Object) As Byte()
@@ -101,7 +101,7 @@ Public Class DeviceConverter
         Return BitConverter.ToInt16(Source, 0)
     End Function
 
-    ''' <summary>Byte配列Listからを取得します。</summary>
+    ''' <summary>Byte配列ListからInt16を取得します。</summary>
     ''' <param name="Source">Byte配列</param>
     ''' <returns></returns>
     Public Shared Function ByteToInt16(Source As List(Of Byte), Optional CleanUpSource As Boolean = True) As Int16
@@ -113,7 +113,7 @@ Public Class DeviceConverter
         Return w
     End Function
 
-    ''' <summary>UInt32からByte配列にを設定します。</summary>
+    ''' <summary>UInt32からByte配列を取得します。</summary>
     ''' <param name="Value"></param>
     ''' <returns></returns>
     Public Shared Function UInt32ToByteArray(Value As Object) As Byte()
@@ -127,7 +127,7 @@ Public Class DeviceConverter
         Return BitConverter.ToUInt32(Source, 0)
     End Function
 
-    ''' <summary>Byte配列Listからを取得します。</summary>
+    ''' <summary>Byte配列ListからUInt32を取得します。</summary>
     ''' <param name="Source">Byte配列</param>
     ''' <returns></returns>
     Public Shared Function ByteToUInt32(Source As List(Of Byte), Optional CleanUpSource As Boolean = True) As UInt32
@@ -141,7 +141,7 @@ Public Class DeviceConverter
         Return w
     End Function
 
-    ''' <summary>Int32からByte配列にを設定します。</summary>
+    ''' <summary>Int32からByte配列を取得します。</summary>
     ''' <param name="Value"></param>
     ''' <returns></returns>
     Public Shared Function Int32ToByteArray(Value As Object) As Byte()
@@ -155,7 +155,7 @@ Public Class DeviceConverter
         Return BitConverter.ToInt32(Source, 0)
     End Function
 
-    ''' <summary>Byte配列Listからを取得します。</summary>
+    ''' <summary>Byte配列ListからInt32を取得します。</summary>
     ''' <param name="Source">Byte配列</param>
     ''' <returns></returns>
     Public Shared Function ByteToInt32(Source As List(Of Byte), Optional CleanUpSource As Boolean = True) As Int32
@@ -167,7 +167,7 @@ Public Class DeviceConverter
         Return w
     End Function
 
-    ''' <summary>Singleからからにを設定します。</summary>
+    ''' <summary>SingleからByte配列を取得します。</summary>
     ''' <param name="Value"></param>
     ''' <returns></returns>
     Public Shared Function SingleToByteArray(Value As Object) As Byte()
@@ -181,7 +181,7 @@ Public Class DeviceConverter
         Return BitConverter.ToSingle(Source, 0)
     End Function
 
-    ''' <summary>Byte配列Listからを取得します。</summary>
+    ''' <summary>Byte配列ListからSingleを取得します。</summary>
     ''' <param name="Source">Byte配列</param>
     ''' <returns></returns>
     Public Shared Function ByteToSingle(Source As List(Of Byte), Optional CleanUpSource As Boolean = True) As Single
@@ -193,7 +193,7 @@ Public Class DeviceConverter
         Return w
     End Function
 
-    ''' <summary>DoubleからからにをwWordを設定します。</summary>
+    ''' <summary>DoubleからByte配列を取得します。</summary>
     ''' <param name="Value"></param>
     ''' <returns></returns>
     Public Shared Function DoubleToByteArray(Value As Object) As Byte()
@@ -207,7 +207,7 @@ Public Class DeviceConverter
         Return BitConverter.ToDouble(Source, 0)
     End Function
 
-    ''' <summary>Byte配列Listからを取得します。</summary>
+    ''' <summary>Byte配列ListからDoubleを取得します。</summary>
     ''' <param name="Source">Byte配列</param>
     ''' <returns></returns>
     Public Shared Function ByteToDouble(Source As List(Of Byte), Optional CleanUpSource As Boolean = True) As Double
@@ -220,7 +220,7 @@ Public Class DeviceConverter
         Return w
     End Function
 
-    ''' <summary>StringからからにをByte(Word単位)を設定します。</summary>
+    ''' <summary>StringからByte配列(Word単位)を取得します。</summary>
     ''' <param name="Value"></param>
     ''' <param name="FormatWords">データ長(Word単位)</param>
     ''' <param name="Encoding">エンコーディング</param>
@@ -276,7 +276,7 @@ Public Class DeviceConverter
         Return WordToBits(Source, DataSizeFlags.DoubleWord)
     End Function
 
-    ''' <summary>UInt-1YWordからBit配列に分割します。</summary>
+    ''' <summary>WordからBit配列に分割します。</summary>
     ''' <param name="Source"></param>
     ''' <param name="DataSize"></param>
     ''' <returns></returns>
@@ -305,21 +305,21 @@ Public Class DeviceConverter
         Return result
     End Function
 
-    ''' <summary>Bit配列からをUInt16に変換します。</summary>
+    ''' <summary>Bit配列をUInt16に変換します。</summary>
     ''' <param name="Source"></param>
     ''' <returns></returns>
     Public Shared Function BitsToSingleWord(Source() As Boolean) As UInt16
         Return BitsToWord(Source, DataSizeFlags.SingleWord)
     End Function
 
-    ''' <summary>Bit配列からをUInt32に変換します。</summary>
+    ''' <summary>Bit配列をUInt32に変換します。</summary>
     ''' <param name="Source"></param>
     ''' <returns></returns>
     Public Shared Function BitsToDoubleWord(Source() As Boolean) As UInt32
         Return BitsToWord(Source, DataSizeFlags.DoubleWord)
     End Function
 
-    ''' <summary>Bit配列からをWordに変換します。</summary>
+    ''' <summary>Bit配列をWordに変換します。</summary>
     ''' <param name="Source"></param>
     ''' <param name="DataSize"></param>
     ''' <returns></returns>
